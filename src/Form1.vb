@@ -314,10 +314,10 @@ Public Class Form1
         Dim h As Integer = 0
         For i = 0 To 2
             For j = 0 To 2
-                ' i is the row and j the column. The value read here is a tile, and satr and
-                ' sotoon become its goal row and goal column.
-                Dim index As Integer = matris(j + (i * 3))
-                Select Case index
+                ' i is the row and j the column. satr and sotoon become the tile's goal row and
+                ' goal column.
+                Dim tile As Integer = matris(j + (i * 3))
+                Select Case tile
                     Case 0
                         sotoon = 0
                         satr = 0
