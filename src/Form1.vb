@@ -146,7 +146,7 @@ Public Class Form1
         If same Then
             MsgBox("")
         Else
-            check((shoro.farzandan(Selected)))
+            check(shoro.farzandan(Selected))
         End If
     End Function
 
