@@ -134,11 +134,11 @@ Public Class Form1
             End If
         Next
         ' Goal layout: tile v sits at index v, with the blank top left.
-        Dim pors() As Integer = {0, 1, 2, 3, 4, 5, 6, 7, 8}
+        Dim pors_check() As Integer = {0, 1, 2, 3, 4, 5, 6, 7, 8}
         Dim same As Boolean = True
         ' The goal test runs on the chosen child after the move, not on the current node.
         For i As Int32 = 0 To 8
-            If shoro.farzandan(Selected).matris(i) <> pors(i) Then
+            If shoro.farzandan(Selected).matris(i) <> pors_check(i) Then
                 same = False
                 Exit For
             End If
